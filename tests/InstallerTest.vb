@@ -91,6 +91,7 @@ Public MustInherit Class InstallerTest
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' DoEvents lets the closed window leave the display, where a child process test would find it.
         If Installer IsNot Nothing Then Installer.Dispose() : Application.DoEvents()
         If Child IsNot Nothing AndAlso Not Child.HasExited Then Child.Kill()
         If Directory.Exists(Root) Then Directory.Delete(Root, True)
