@@ -9,6 +9,8 @@ Public MustInherit Class InstallerTest
     Implements IDisposable
 
     Protected ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "bcrai-test-" & Guid.NewGuid().ToString("N"))
+    ' Where StartCopy puts the copy of the built installer and its payload.
+    Protected ReadOnly AppCopy As String = Path.Combine(Root, "app")
     Protected Installer As BC_Regional_AI_Installer.BC_Regional_AI_Installer
     Private Child As Process
 
@@ -67,12 +69,11 @@ Public MustInherit Class InstallerTest
 
     ''' <summary>Copies the test output (the built installer and its payload) and starts it as its own process.</summary>
     Protected Function StartCopy(ByVal ParamArray remove() As String) As Process
-        Dim strApp As String = Path.Combine(Root, "app")
-        My.Computer.FileSystem.CopyDirectory(Application.StartupPath, strApp)
+        My.Computer.FileSystem.CopyDirectory(Application.StartupPath, AppCopy)
         For Each strItem As String In remove
-            If Directory.Exists(Path.Combine(strApp, strItem)) Then Directory.Delete(Path.Combine(strApp, strItem), True) Else File.Delete(Path.Combine(strApp, strItem))
+            If Directory.Exists(Path.Combine(AppCopy, strItem)) Then Directory.Delete(Path.Combine(AppCopy, strItem), True) Else File.Delete(Path.Combine(AppCopy, strItem))
         Next
-        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(strApp, "BCRegionalAIInstaller.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = strApp}
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppCopy, "BCRegionalAIInstaller.exe") & """") With {.UseShellExecute = False, .WorkingDirectory = AppCopy}
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         Child = Process.Start(info)
         Return Child

@@ -82,13 +82,12 @@ Public Class JobTests
     <Fact>
     Public Sub Job7_CancelDeletesThePayloadAndEnds()
         Dim p As Process = StartCopy()
-        Dim strApp As String = Path.Combine(Root, "app")
-        File.WriteAllText(Path.Combine(strApp, "CYYJ (2007) Custom AI Readme.txt"), "")
+        File.WriteAllText(Path.Combine(AppCopy, "CYYJ (2007) Custom AI Readme.txt"), "")
         OnWindow("BC Regional AI Installer V1.1", "windowfocus key shift+Tab space")
         Assert.True(p.WaitForExit(30000))
         For Each strItem As String In {"Traffic_BCRegional_FS9.bgl", "Traffic_BCRegional_FSX.bgl", "FlightPlans", "AI Aircraft", "BC Regional AI User Manual.pdf", "CYYJ (2007) Custom AI Readme.txt"}
-            Assert.False(File.Exists(Path.Combine(strApp, strItem)) Or Directory.Exists(Path.Combine(strApp, strItem)), strItem)
+            Assert.False(File.Exists(Path.Combine(AppCopy, strItem)) Or Directory.Exists(Path.Combine(AppCopy, strItem)), strItem)
         Next
-        Assert.True(File.Exists(Path.Combine(strApp, "BCRegionalAIInstaller.exe")))
+        Assert.True(File.Exists(Path.Combine(AppCopy, "BCRegionalAIInstaller.exe")))
     End Sub
 End Class
