@@ -196,13 +196,15 @@ Public Class BC_Regional_AI_Installer
 
         fEnable = strPath_FS9 <> ""
         chkInstall_FS9.Enabled = fEnable
-        ' A checkbox can stay ticked while disabled. For that reason, the folder controls
-        ' depend on both the simulator path and the tick.
+        ' A disabled checkbox is also unticked, so that no install runs for a simulator
+        ' without its path. The folder controls depend on both the path and the tick.
+        If Not fEnable Then chkInstall_FS9.Checked = False
         fEnable = fEnable And chkInstall_FS9.Checked
         tbInstallationFolder_FS9.Enabled = fEnable
         btnSelectFolder_FS9.Enabled = fEnable
         fEnable = strPath_FSX <> ""
         chkInstall_FSX.Enabled = fEnable
+        If Not fEnable Then chkInstall_FSX.Checked = False
         fEnable = fEnable And chkInstall_FSX.Checked
         tbInstallationFolder_FSX.Enabled = fEnable
         btnSelectFolder_FSX.Enabled = fEnable

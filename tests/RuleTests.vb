@@ -58,6 +58,10 @@ Public Class RuleTests
         Assert.False(Installer.btnInstall.Enabled)
         TypeAndLeave(Installer.tbInstallationFolder_FSX, Path.Combine(Root, "FSX AI"))
         Assert.True(Installer.btnInstall.Enabled)
+        ' Clearing FS9's folder unticks it too, so Install runs for FSX alone.
+        TypeAndLeave(Installer.tbPath_FS9, "")
+        Assert.False(Installer.chkInstall_FS9.Checked)
+        Assert.True(Installer.btnInstall.Enabled)
         Installer.chkInstall_FS9.Checked = False
         Installer.chkInstall_FSX.Checked = False
         Assert.False(Installer.btnInstall.Enabled)
