@@ -257,9 +257,10 @@ Public Class BC_Regional_AI_Installer
 
     ''' <summary>
     ''' The probe folder is created and deleted to test write access. If a folder with that name
-    ''' already exists, the test is skipped.
+    ''' already exists, the test is skipped. Returns False, after a message, when the folder
+    ''' cannot be written.
     ''' </summary>
-    Private Sub CheckPrivileges(ByVal strPath_TopFolder As String)
+    Private Function CheckPrivileges(ByVal strPath_TopFolder As String) As Boolean
         'Test for insufficient privileges by trying to create a new folder
         If Not My.Computer.FileSystem.DirectoryExists(strPath_TopFolder & "\CYYJ Install Test") Then
             Try
@@ -268,16 +269,18 @@ Public Class BC_Regional_AI_Installer
             Catch ex As Exception
                 MsgBox("You do not have sufficient privileges to run this installer.  Please log on as administrator and try again" & vbNewLine & _
                        "The text of the system error message follows:" & vbNewLine & ex.Message)
+                Return False
             End Try
         End If
-    End Sub
+        Return True
+    End Function
     Private Sub InstallAIFiles(ByVal strPath_FS As String, _
                                 ByVal strPath_Install As String, _
                                 ByVal strPath_Aircraft As String, _
                                 ByVal strFS As String)
 
         If MsgBox("Please confirm that BC Regional AI for " & strFS & " is to be installed to the folder """ & strPath_Install & """", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            CheckPrivileges(strPath_Install)
+            If Not CheckPrivileges(strPath_Install) Then Exit Sub
             ' Aircraft go into the simulator's own aircraft folder, not the install folder.
             ' Existing files are overwritten.
             My.Computer.FileSystem.CopyDirectory(Application.StartupPath & "\AI Aircraft", strPath_Aircraft, True)

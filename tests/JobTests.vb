@@ -70,8 +70,13 @@ Public Class JobTests
         Dim strFS9 As String = ShowInstallerWith("FS9")
         Installer.chkInstall_FS9.Checked = True
         Installer.chkSource.Checked = True
-        Answering(Sub() Installer.btnInstall.PerformClick(), DialogResult.Yes, DialogResult.OK)
         Dim strInstall As String = Path.Combine(strFS9, "Addon Scenery", "BC Regional AI")
+        ' A folder that even root cannot write: after the probe's message nothing is copied, and no success.
+        TypeAndLeave(Installer.tbInstallationFolder_FS9, "/sys/BC Regional AI")
+        Answering(Sub() Installer.btnInstall.PerformClick(), DialogResult.Yes, DialogResult.OK)
+        Assert.False(Directory.Exists(Path.Combine(strFS9, "Aircraft")))
+        TypeAndLeave(Installer.tbInstallationFolder_FS9, strInstall)
+        Answering(Sub() Installer.btnInstall.PerformClick(), DialogResult.Yes, DialogResult.OK)
         Assert.True(Directory.Exists(Path.Combine(strFS9, "Aircraft", "Placeholder Aircraft")))
         Assert.True(File.Exists(Path.Combine(strInstall, "Scenery", "Traffic_BCRegional_FS9.bgl")))
         Assert.True(File.Exists(Path.Combine(strInstall, "BC Regional AI User Manual.pdf")))
