@@ -29,12 +29,12 @@ Public Class BC_Regional_AI_Installer
             strError = "5"
         End If
         If strError <> "" Then
-            MsgBox("Some of the files required for the installation of BC Regional AI are missing. Either the downloaded installation file has been damaged or files have been removed from it or from the installation folder. (Error code: " & strError & ")" & Chr(13) & Chr(13) & _
-            "Error   Missing File/Folder" & Chr(13) & _
-            "  1   FS9 Traffic File" & Chr(13) & _
-            "  2   FSX Traffic File" & Chr(13) & _
-            "  3   FlightPlans" & Chr(13) & _
-            "  4   AI Aircraft" & Chr(13) & _
+            MsgBox("Some of the files required for the installation of BC Regional AI are missing. Either the downloaded installation file has been damaged or files have been removed from it or from the installation folder. (Error code: " & strError & ")" & vbCr & vbCr & _
+            "Error   Missing File/Folder" & vbCr & _
+            "  1   FS9 Traffic File" & vbCr & _
+            "  2   FSX Traffic File" & vbCr & _
+            "  3   FlightPlans" & vbCr & _
+            "  4   AI Aircraft" & vbCr & _
             "  5   User Manual")
             End
         End If
