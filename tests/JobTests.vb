@@ -5,13 +5,13 @@ Public Class JobTests
     Friend Const FlightSimulator As String = "Software\Microsoft\Microsoft Games\flight simulator\"
 
     <Fact>
-    Public Sub Job1_WithThePayloadTheWindowOpensWithItsTitle()
+    Public Sub WithThePayloadTheWindowOpensWithItsTitle()
         ShowInstaller()
         Assert.Equal("BC Regional AI Installer V1.1", Installer.Text)
     End Sub
 
     <Fact>
-    Public Sub Job1_WithAnItemMissingTheProgramEndsAtAMessage()
+    Public Sub WithAnItemMissingTheProgramEndsAtAMessage()
         Dim p As Process = StartCopy("FlightPlans")
         Assert.True(OnWindow("^BCRegionalAIInstaller$"))
         Assert.False(OnWindow("BC Regional AI Installer V1.1", fWait:=False))
@@ -20,7 +20,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job2_ARegisteredSimulatorIsShownOnlyWhereItsExeIs()
+    Public Sub ARegisteredSimulatorIsShownOnlyWhereItsExeIs()
         Dim strFS9 As String = NewSimulator("FS9")
         Dim strFSX As String = NewSimulator("FSX")
         File.Delete(Path.Combine(strFSX, "FSX.exe"))
@@ -35,7 +35,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job3_ATypedSimulatorFolderIsAcceptedOnlyWithItsExe()
+    Public Sub ATypedSimulatorFolderIsAcceptedOnlyWithItsExe()
         Dim strFS9 As String = NewSimulator("FS9")
         ShowInstaller()
         Answering(Sub() TypeAndLeave(Installer.tbPath_FS9, Root), DialogResult.OK)
@@ -47,7 +47,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job4_TickingInstallForSuggestsTheAddonSceneryFolder()
+    Public Sub TickingInstallForSuggestsTheAddonSceneryFolder()
         Dim strFS9 As String = ShowInstallerWith("FS9")
         Answering(Sub() Installer.chkInstall_FS9.Checked = True)
         Assert.Equal(strFS9 & "\Addon Scenery\BC Regional AI", Installer.tbInstallationFolder_FS9.Text)
@@ -55,7 +55,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job5_AnInstallationFolderInUseIsClearedWhenNotConfirmed()
+    Public Sub AnInstallationFolderInUseIsClearedWhenNotConfirmed()
         Dim strFS9 As String = ShowInstallerWith("FS9")
         Dim strInUse As String = Path.Combine(Root, "InUse")
         Directory.CreateDirectory(Path.Combine(strInUse, "scenery"))
@@ -66,7 +66,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job6_InstallCopiesThePayloadAndEnablesFinish()
+    Public Sub InstallCopiesThePayloadAndEnablesFinish()
         Dim strFS9 As String = ShowInstallerWith("FS9")
         Installer.chkInstall_FS9.Checked = True
         Installer.chkSource.Checked = True
@@ -85,7 +85,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job7_CancelDeletesThePayloadAndEnds()
+    Public Sub CancelDeletesThePayloadAndEnds()
         Dim p As Process = StartCopy()
         File.WriteAllText(Path.Combine(AppCopy, "CYYJ (2007) Custom AI Readme.txt"), "")
         OnWindow("BC Regional AI Installer V1.1", "windowfocus key shift+Tab space")
