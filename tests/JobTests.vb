@@ -56,7 +56,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub AnInstallationFolderInUseIsClearedWhenNotConfirmed()
-        Dim strFS9 As String = ShowInstallerWith("FS9")
+        ShowInstallerWith("FS9")
         Dim strInUse As String = Path.Combine(Root, "InUse")
         Directory.CreateDirectory(Path.Combine(strInUse, "scenery"))
         Installer.chkInstall_FS9.Checked = True

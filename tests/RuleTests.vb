@@ -43,7 +43,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub InstallNeedsATickedSimulatorAndAFolderForEachTickedOne()
-        Dim strFS9 As String = ShowInstallerWith("FS9")
+        ShowInstallerWith("FS9")
         Dim strFSX As String = NewSimulator("FSX")
         Directory.CreateDirectory(Path.Combine(strFSX, "Addon Scenery", "BC Regional AI"))
         TypeAndLeave(Installer.tbPath_FSX, strFSX)
